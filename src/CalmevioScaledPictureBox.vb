@@ -479,18 +479,20 @@ Public Class CalmevioScaledPictureBox
 
     ''' <summary>
     ''' Uses Transform(RectangleF), so rect.Location becomes the pixel top-left. The filled area
-    ''' reaches from rect.Y down to rect.Y - rect.Height in scaled units.
+    ''' reaches from rect.Y down to rect.Y - rect.Height in scaled units. Center first moves
+    ''' rect.Location from the centre to that corner, as in DrawScaledEllipse.
     ''' </summary>
     Public Sub FillScaledRectangle(ByVal brush As Brush, ByVal rect As RectangleF, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
         Dim Mtx = _Graphics.Transform
         _Graphics.ResetTransform()
+        If center = ObjectAlignment.Center Then rect.Offset(-rect.Width / 2.0F, rect.Height / 2.0F)
         Dim pt = Transform(rect)
         _Graphics.FillRectangle(brush, pt)
         _Graphics.Transform = Mtx
     End Sub
 
     Public Sub FillScaledRectangle(ByVal brush As Brush, ByVal x As Single, ByVal y As Single, ByVal width As Single, ByVal height As Single, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
-        FillScaledRectangle(brush, New RectangleF(x, y, width, height), ObjectAlignment.Standard)
+        FillScaledRectangle(brush, New RectangleF(x, y, width, height), center)
     End Sub
 
     Public Sub DrawEllipse(ByVal pen As Pen, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
@@ -567,7 +569,7 @@ Public Class CalmevioScaledPictureBox
     End Sub
 
     Public Sub FillEllipse(ByVal brush As Brush, ByVal rect As Rectangle, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
-        FillEllipse(brush, rect.X, rect.Y, rect.Width, rect.Height, ObjectAlignment.Center)
+        FillEllipse(brush, rect.X, rect.Y, rect.Width, rect.Height, center)
     End Sub
 
     Public Sub FillEllipse(ByVal brush As Brush, ByVal x As Single, ByVal y As Single, ByVal width As Single, ByVal height As Single, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
@@ -582,7 +584,7 @@ Public Class CalmevioScaledPictureBox
     End Sub
 
     Public Sub FillEllipse(ByVal brush As Brush, ByVal rect As RectangleF, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
-        FillEllipse(brush, rect.X, rect.Y, rect.Width, rect.Height, ObjectAlignment.Center)
+        FillEllipse(brush, rect.X, rect.Y, rect.Width, rect.Height, center)
     End Sub
 
     Public Sub FillScaledEllipse(ByVal brush As Brush, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
@@ -608,7 +610,7 @@ Public Class CalmevioScaledPictureBox
     End Sub
 
     Public Sub FillScaledEllipse(ByVal brush As Brush, ByVal rect As RectangleF, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
-        FillScaledEllipse(brush, rect.X, rect.Y, rect.Width, rect.Height, ObjectAlignment.Center)
+        FillScaledEllipse(brush, rect.X, rect.Y, rect.Width, rect.Height, center)
     End Sub
 
     Private Sub CalmevioScaledPictureBox_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize

@@ -324,16 +324,18 @@ Public Class ScaledBitmap
     End Sub
     ''' <summary>
     ''' The rectangle is in scaled units, and its Y is the top edge, as in Transform(RectangleF).
+    ''' With Center its X and Y are the centre instead, as in DrawScaledEllipse.
     ''' </summary>
     Public Sub FillScaledRectangle(brush As Brush, rect As RectangleF, Optional center As ObjectAlignment = ObjectAlignment.Standard)
         Dim Matrix As Matrix = _Graphics.Transform
         _Graphics.ResetTransform()
+        If center = ObjectAlignment.Center Then rect.Offset(-rect.Width / 2, rect.Height / 2)
         Dim sRect As RectangleF = Transform(rect)
         _Graphics.FillRectangle(brush, sRect)
         _Graphics.Transform = Matrix
     End Sub
     Public Sub FillScaledRectangle(brush As Brush, x As Single, y As Single, width As Single, height As Single, Optional center As ObjectAlignment = ObjectAlignment.Standard)
-        FillScaledRectangle(brush, New RectangleF(x, y, width, height), ObjectAlignment.Standard)
+        FillScaledRectangle(brush, New RectangleF(x, y, width, height), center)
     End Sub
     Public Sub DrawEllipse(pen As Pen, x As Integer, y As Integer, width As Integer, height As Integer, Optional center As ObjectAlignment = ObjectAlignment.Standard)
         Dim Matrix As Matrix = _Graphics.Transform
@@ -399,7 +401,7 @@ Public Class ScaledBitmap
         _Graphics.Transform = Matrix
     End Sub
     Public Sub FillEllipse(brush As Brush, rect As Rectangle, Optional center As ObjectAlignment = ObjectAlignment.Standard)
-        FillEllipse(brush, rect.X, rect.Y, rect.Width, rect.Height, ObjectAlignment.Center)
+        FillEllipse(brush, rect.X, rect.Y, rect.Width, rect.Height, center)
     End Sub
     Public Sub FillEllipse(brush As Brush, x As Single, y As Single, width As Single, height As Single, Optional center As ObjectAlignment = ObjectAlignment.Standard)
         Dim Matrix As Matrix = _Graphics.Transform
@@ -412,7 +414,7 @@ Public Class ScaledBitmap
         _Graphics.Transform = Matrix
     End Sub
     Public Sub FillEllipse(brush As Brush, rect As RectangleF, Optional center As ObjectAlignment = ObjectAlignment.Standard)
-        FillEllipse(brush, rect.X, rect.Y, rect.Width, rect.Height, ObjectAlignment.Center)
+        FillEllipse(brush, rect.X, rect.Y, rect.Width, rect.Height, center)
     End Sub
     Public Sub FillScaledEllipse(brush As Brush, x As Integer, y As Integer, width As Integer, height As Integer, Optional center As ObjectAlignment = ObjectAlignment.Standard)
         FillScaledEllipse(brush, CSng(x), CSng(y), CSng(width), CSng(height), center)
@@ -431,7 +433,7 @@ Public Class ScaledBitmap
         _Graphics.Transform = Matrix
     End Sub
     Public Sub FillScaledEllipse(brush As Brush, rect As RectangleF, Optional center As ObjectAlignment = ObjectAlignment.Standard)
-        FillScaledEllipse(brush, rect.X, rect.Y, rect.Width, rect.Height, ObjectAlignment.Center)
+        FillScaledEllipse(brush, rect.X, rect.Y, rect.Width, rect.Height, center)
     End Sub
 
 

@@ -51,6 +51,43 @@ Public Class RulesTests
         Next
     End Sub
 
+    ' In 200x100 pixels for 20x10 units, (5, 2) is pixel (50, 79) and one unit is 10 pixels. With
+    ' Standard a 10 pixel shape hangs right and down from that pixel, with Center it sits around it.
+    Private Shared Sub AssertShape(Bmp As Bitmap, Blue As Point, NotBlue As Point)
+        Assert.Equal(Color.Blue.ToArgb, Bmp.GetPixel(Blue.X, Blue.Y).ToArgb)
+        Assert.NotEqual(Color.Blue.ToArgb, Bmp.GetPixel(NotBlue.X, NotBlue.Y).ToArgb)
+    End Sub
+
+    Private Shared Function Drawn(Draw As Action(Of ScaledBitmap)) As Bitmap
+        Dim sbmp As New ScaledBitmap(New Size(200, 100), New SizeF(20, 10), New PointF(0, 0))
+        Draw(sbmp)
+        Return sbmp.getBitmap
+    End Function
+
+    Private Shared Function Painted(Draw As Action(Of CalmevioScaledPictureBox)) As Bitmap
+        Dim Box As New CalmevioScaledPictureBox With {.Size = New Size(200, 100), .ScaledSize = New SizeF(20, 10)}
+        AddHandler Box.Paint, Sub() Draw(Box)
+        Dim Bmp As New Bitmap(200, 100)
+        Box.DrawToBitmap(Bmp, Box.ClientRectangle)
+        Return Bmp
+    End Function
+
+    <Fact>
+    Public Sub ScaledBitmapAndPictureBoxShapesKeepTheCallersAlignment()
+        For Each Bmp In {Drawn(Sub(s) s.FillEllipse(Brushes.Blue, New Rectangle(5, 2, 10, 10))),
+                         Drawn(Sub(s) s.FillEllipse(Brushes.Blue, New RectangleF(5, 2, 10, 10))),
+                         Drawn(Sub(s) s.FillScaledEllipse(Brushes.Blue, New RectangleF(5, 2, 1, 1))),
+                         Painted(Sub(b) b.FillEllipse(Brushes.Blue, New Rectangle(5, 2, 10, 10))),
+                         Painted(Sub(b) b.FillEllipse(Brushes.Blue, New RectangleF(5, 2, 10, 10))),
+                         Painted(Sub(b) b.FillScaledEllipse(Brushes.Blue, New RectangleF(5, 2, 1, 1)))}
+            AssertShape(Bmp, New Point(55, 84), New Point(50, 79))
+        Next
+        For Each Bmp In {Drawn(Sub(s) s.FillScaledRectangle(Brushes.Blue, 5, 2, 1, 1, ScaledBitmap.ObjectAlignment.Center)),
+                         Painted(Sub(b) b.FillScaledRectangle(Brushes.Blue, 5, 2, 1, 1, CalmevioScaledPictureBox.ObjectAlignment.Center))}
+            AssertShape(Bmp, New Point(46, 75), New Point(57, 86))
+        Next
+    End Sub
+
     <Fact>
     Public Sub PictureBoxPaintBuildsTheTransformOfItsComments()
         Dim Box As New CalmevioScaledPictureBox With {.Size = New Size(200, 100), .ScaledSize = New SizeF(1000, 1000)}
