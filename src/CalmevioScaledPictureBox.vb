@@ -14,7 +14,7 @@ Public Class CalmevioScaledPictureBox
     Private _ScaledSize As SizeF = New SizeF(1000, 1000)
     Private _Graphics As Graphics
     Private _OrgSize As New Size(0, 0)
-    Private _OrgScale As SizeF
+    Private _OrgScale As SizeF = _ScaledSize
     Private _ScalingMode As ScalingModes = ScalingModes.Zoom
     Private _DrawCoordinates As Boolean = True
 
@@ -623,8 +623,7 @@ Public Class CalmevioScaledPictureBox
         ' Extend keeps pixels per unit fixed by growing ScaledSize with the control. Example:
         ' _OrgScale 1000x1000, _OrgSize 200x100 and a new size of 400x100 give 2000x1000.
         If _ScalingMode = ScalingModes.Extend Then
-            ' _OrgScale is only filled by the ScaledSize setter, so Extend needs ScaledSize to
-            ' have been assigned first.
+            ' _OrgScale starts as the default ScaledSize, and the ScaledSize setter replaces it.
             Dim nx = _OrgScale.Width * Size.Width / _OrgSize.Width
             Dim ny = _OrgScale.Height * Size.Height / _OrgSize.Height
             ' This writes the field directly rather than the ScaledSize property, so _OrgScale

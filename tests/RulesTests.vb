@@ -107,6 +107,10 @@ Public Class RulesTests
         Box.Size = New Size(800, 50)
         Assert.Equal(New SizeF(40, 5), Box.ScaledSize)
         Assert.Equal(1, Raised)
+        ' A box left at the default 1000x1000 scales from that.
+        Dim Fresh As New CalmevioScaledPictureBox With {.ScalingMode = CalmevioScaledPictureBox.ScalingModes.Extend}
+        Fresh.Size = New Size(Fresh.Width * 2, Fresh.Height)
+        Assert.Equal(New SizeF(2000, 1000), Fresh.ScaledSize)
     End Sub
 
     <Fact>
