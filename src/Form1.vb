@@ -185,6 +185,7 @@ Public Class Form1
         pbWorld.Refresh()
         pbSingle.Refresh()
         pbDirectivity.Refresh()
+        pbDirectiveSingle.Refresh()
     End Sub
 
     Private Sub nuTransmitterCount_ValueChanged(sender As Object, e As EventArgs) Handles nuTransmitterCount.ValueChanged
