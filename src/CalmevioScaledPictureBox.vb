@@ -217,9 +217,10 @@ Public Class CalmevioScaledPictureBox
     ''' </summary>
     Public Function InversTransform(ByVal pt As PointF) As PointF
         Dim pts As PointF() = {pt}
-        Dim M = _TransformMatrix.Clone()
-        M.Invert()
-        M.TransformPoints(pts)
+        Using M = _TransformMatrix.Clone()
+            M.Invert()
+            M.TransformPoints(pts)
+        End Using
         Return pts(0)
     End Function
 
@@ -235,6 +236,7 @@ Public Class CalmevioScaledPictureBox
         Dim ScaleX As Single = r.Width / _ScaledSize.Width
         Dim ScaleY As Single = -r.Height / _ScaledSize.Height
 
+        _TransformMatrix.Dispose()
         _TransformMatrix = New Matrix()
 
         _TransformMatrix.Translate(-_Origin.X, -_Origin.Y)

@@ -82,7 +82,9 @@ Public Class Form1
                 Next
                 ' Dividing by the count maps all emitters adding in phase to full red, 255.
                 Dim col As Color = Color.FromArgb(CInt(v.Amplitude / Transmitters.Count * 255), 0, 0)
-                sbmp.FillRectangle(New SolidBrush(col), x, y, StepWidth, StepWidth, ScaledBitmap.ObjectAlignment.Center)
+                Using myBrush As New SolidBrush(col)
+                    sbmp.FillRectangle(myBrush, x, y, StepWidth, StepWidth, ScaledBitmap.ObjectAlignment.Center)
+                End Using
             Next
         Next
 
@@ -111,8 +113,9 @@ Public Class Form1
         End If
         pbWorld.BackgroundImage = pbWorldBackgroundBitmap
 
-        Dim myPen As New Pen(Color.LightGreen, 5)
-        pbWorld.DrawLine(myPen, ScaledLeft, Rspl, ScaledRight, Rspl)
+        Using myPen As New Pen(Color.LightGreen, 5)
+            pbWorld.DrawLine(myPen, ScaledLeft, Rspl, ScaledRight, Rspl)
+        End Using
 
         Cursor = Cursors.Default
     End Sub
@@ -126,8 +129,9 @@ Public Class Form1
         End If
         pbSingle.BackgroundImage = pbSingleBackgroundBitmap
 
-        Dim myPen As New Pen(Color.LightGreen, 5)
-        pbSingle.DrawLine(myPen, ScaledLeft, Rspl, ScaledRight, Rspl)
+        Using myPen As New Pen(Color.LightGreen, 5)
+            pbSingle.DrawLine(myPen, ScaledLeft, Rspl, ScaledRight, Rspl)
+        End Using
 
         Cursor = Cursors.Default
     End Sub

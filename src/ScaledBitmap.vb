@@ -138,9 +138,10 @@ Public Class ScaledBitmap
         Dim Points() As PointF = {pt}
         ' The matrix is cloned so that inverting it leaves the stored matrix unchanged. This maps
         ' pixel coordinates back to scaled coordinates.
-        Dim IvertierteMatrix As Matrix = _TransformMatrix.Clone
-        IvertierteMatrix.Invert()
-        IvertierteMatrix.TransformPoints(Points)
+        Using IvertierteMatrix As Matrix = _TransformMatrix.Clone
+            IvertierteMatrix.Invert()
+            IvertierteMatrix.TransformPoints(Points)
+        End Using
         Return Points(0)
     End Function
 
