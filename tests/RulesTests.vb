@@ -39,9 +39,7 @@ Public Class RulesTests
 
     <Fact>
     Public Sub ScaledBitmapCentresAFilledRectangleOnItsPixel()
-        Dim sbmp As New ScaledBitmap(New Size(200, 100), New SizeF(20, 10), New PointF(0, 0))
-        sbmp.FillRectangle(Brushes.Blue, 5.0F, 2.0F, 10, 10, ScaledBitmap.ObjectAlignment.Center)
-        Dim Bmp = sbmp.getBitmap
+        Dim Bmp = Drawn(Sub(s) s.FillRectangle(Brushes.Blue, 5.0F, 2.0F, 10, 10, ScaledBitmap.ObjectAlignment.Center))
         ' (5, 2) is pixel (50, 79), so the 10 pixels run from 45 to 54 and from 74 to 83.
         For Each p In {New Point(45, 74), New Point(54, 83), New Point(50, 79)}
             Assert.Equal(Color.Blue.ToArgb, Bmp.GetPixel(p.X, p.Y).ToArgb)
