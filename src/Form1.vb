@@ -51,11 +51,11 @@ Public Class Form1
         ' The ratio is path difference over spacing, with 8.6 mm as the wavelength. Example: 30 %
         ' at 15 mm gives Asin(0.172), about 9.9°. The controls keep the ratio within ±8.6/10, so
         ' Asin always gets a valid argument.
-        Dim r As Double = Asin(nuPhaseShift.Value / 100 * 8.6 / nuDistance.Value) * 180 / PI
+        Dim r As Double = Asin(nuPhaseShift.Value / 100 * Transmitter.Lambda / nuDistance.Value) * 180 / PI
         lblRichtungswinkel.Text = r.ToString("0.0")
         ' Converts to microseconds: 30 % gives 2.58 mm, which is 0.00258 m / 342 m/s, about 7.5
         ' μs.
-        lblTimeShift.Text = (nuPhaseShift.Value / 100 * 8.6 / 1000 / 342 * 1000000).ToString("0.0")
+        lblTimeShift.Text = (nuPhaseShift.Value / 100 * Transmitter.Lambda / 1000 / Transmitter.c * 1000000).ToString("0.0")
 
         For x As Decimal = 0 To nuTransmitterCount.Value - 1
             UsArray.Add(New Transmitter(p + CSng(x * nuDistance.Value)))
@@ -98,7 +98,7 @@ Public Class Form1
         For Alpha As Double = 10 To 170 Step 10
             ' Guide rays every 10° reach the bottom edge at x = depth / tan(angle). 0° and 180°
             ' are skipped because tan is 0 there.
-            Dim x As Single = 0 + CSng(ScaledY1 / Tan(Alpha / 180 * PI))
+            Dim x As Single = CSng(ScaledY1 / Tan(Alpha / 180 * PI))
             sbmp.DrawLine(Pens.White, 0, 0, x, ScaledY1)
         Next
         Return sbmp.getBitmap
@@ -144,7 +144,7 @@ Public Class Form1
         Next
 
         For Alpha As Double = 10 To 170 Step 10
-            Dim x As Single = 0 + CSng(ScaledPictureBox.ScaledTop / Tan(Alpha / 180 * PI))
+            Dim x As Single = CSng(ScaledPictureBox.ScaledTop / Tan(Alpha / 180 * PI))
             ScaledPictureBox.DrawLine(Pens.LightGreen, 0, 0, x, ScaledPictureBox.ScaledTop)
         Next
 
@@ -172,7 +172,7 @@ Public Class Form1
     End Sub
 
 
-    Private Sub pbDirective_Paint(sender As Object, e As PaintEventArgs) Handles pbDirectivity.Paint
+    Private Sub pbDirectivity_Paint(sender As Object, e As PaintEventArgs) Handles pbDirectivity.Paint
         DrawDirective(pbDirectivity, UsArray)
     End Sub
 
@@ -183,7 +183,7 @@ Public Class Form1
     Private Sub vsDistance_Scroll(sender As Object, e As ScrollEventArgs) Handles vsDistance.Scroll
         ' The scrollbar is inverted: value 50 gives 1500, shown as 150 cm. Large values would go
         ' negative, so the result is clamped to 20.
-        Rspl = CSng((200 - vsDistance.Value) * 10)
+        Rspl = (200 - vsDistance.Value) * 10
         If Rspl < 20 Then Rspl = 20
         lblDistance.Text = CInt(Rspl / 10).ToString & " cm"
         pbWorld.Refresh()
