@@ -1,5 +1,5 @@
 Public Class Transmitter
-    Public Const PI2 = Math.PI / 2
+    Public Const HalfPI = Math.PI / 2
     Public PositionX As Single
     Public Const Width As Integer = 10
     Public Const Height As Integer = 10
@@ -10,10 +10,9 @@ Public Class Transmitter
         PositionX = x
     End Sub
     Public Function getWaveVector(x As Double, y As Double, PhaseShift As Double) As WaveVector
-        Dim k As Double = 1
         ' The transmitter sits at (PositionX, 0). Its phase grows by 2π per Lambda of distance.
         Dim Phase As Double = Math.Sqrt((PositionX - x) ^ 2 + y ^ 2) / Lambda * 2 * Math.PI + PhaseShift
-        Return New WaveVector(k * WinkelAbhängigkeit(x, y), Phase)
+        Return New WaveVector(WinkelAbhängigkeit(x, y), Phase)
 
     End Function
     Public Function WinkelAbhängigkeit(x As Double, y As Double) As Double
@@ -21,10 +20,10 @@ Public Class Transmitter
         Dim a As Double = Math.Atan2(y, x)
         ' The mirroring makes left and right match. After the next line, a is the angle from the
         ' vertical.
-        If a > PI2 Then
+        If a > HalfPI Then
             a = Math.PI - a
         End If
-        a = PI2 - a
+        a = HalfPI - a
         ' The result is divided by the constant term so that a = 0 (straight above) gives 1. Along
         ' the x axis, a = π/2 gives about 0.04.
         Return (-1.7544 * (a ^ 4) + 7.0738 * (a ^ 3) - 8.1318 * (a ^ 2) - 0.0356 * a + 3.5304) / 3.5304
