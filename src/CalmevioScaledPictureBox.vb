@@ -265,14 +265,14 @@ Public Class CalmevioScaledPictureBox
             ' top-left, then the upper-right corner in scaled units top-right.
             _Graphics.DrawString(Origin.ToString, SystemFonts.DialogFont, Brushes.Brown, 5, Height - 20)
             Dim str = "{Width=" & _ScaledSize.Width & "}"
-            Dim sz = _Graphics.MeasureString(str.ToString(), SystemFonts.DialogFont)
+            Dim sz = _Graphics.MeasureString(str, SystemFonts.DialogFont)
             _Graphics.DrawString(str, SystemFonts.DialogFont, Brushes.Brown, Width - sz.Width - 5, Height - sz.Height - 5)
             str = "{Height=" & _ScaledSize.Height & "}"
-            sz = _Graphics.MeasureString(str.ToString(), SystemFonts.DialogFont)
+            sz = _Graphics.MeasureString(str, SystemFonts.DialogFont)
             _Graphics.DrawString(str, SystemFonts.DialogFont, Brushes.Brown, 5, 5)
             ' This is ScaledRight and ScaledTop, i.e. Origin plus ScaledSize.
             str = "{X=" & _ScaledSize.Width + _Origin.X & ", Y=" & _ScaledSize.Height + _Origin.Y & "}"
-            sz = _Graphics.MeasureString(str.ToString(), SystemFonts.DialogFont)
+            sz = _Graphics.MeasureString(str, SystemFonts.DialogFont)
             _Graphics.DrawString(str, SystemFonts.DialogFont, Brushes.Brown, Width - sz.Width - 5, 5)
         End If
     End Sub

@@ -79,12 +79,12 @@ Public Class ScaledBitmap
     End Function
     Public Function Transform(pts() As PointF) As PointF()
         ' This returns a new array and leaves pts in scaled units.
-        Dim Points() As PointF = CType(pts.Clone, PointF()).ToArray
+        Dim Points() As PointF = CType(pts.Clone, PointF())
         _TransformMatrix.TransformPoints(Points)
         Return Points
     End Function
     Public Function Transform(pts() As Point) As Point()
-        Dim Points() As Point = CType(pts.Clone, Point()).ToArray
+        Dim Points() As Point = CType(pts.Clone, Point())
         _TransformMatrix.TransformPoints(Points)
         Return Points
     End Function
@@ -138,9 +138,9 @@ Public Class ScaledBitmap
         Dim Points() As PointF = {pt}
         ' The matrix is cloned so that inverting it leaves the stored matrix unchanged. This maps
         ' pixel coordinates back to scaled coordinates.
-        Using IvertierteMatrix As Matrix = _TransformMatrix.Clone
-            IvertierteMatrix.Invert()
-            IvertierteMatrix.TransformPoints(Points)
+        Using InvertierteMatrix As Matrix = _TransformMatrix.Clone
+            InvertierteMatrix.Invert()
+            InvertierteMatrix.TransformPoints(Points)
         End Using
         Return Points(0)
     End Function
