@@ -42,6 +42,7 @@ Public Class ScaledBitmap
             ' The y scale is negative so scaled y grows upward while pixel y grows downward.
             ' ScaledSize width and height must not be zero.
             Dim ScaleY As Single = -.Height / _ScaledSize.Height
+            _TransformMatrix.Dispose()
             _TransformMatrix = New Matrix
             ' Order matters. The origin is subtracted in scaled units first, then the scale and
             ' the final shift are appended after it.
